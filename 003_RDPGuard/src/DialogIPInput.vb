@@ -1,0 +1,113 @@
+Option Compare Text
+Public Class DialogIPInput
+
+    Public Sub New()
+        ' Dieser Aufruf ist für den Designer erforderlich.
+        InitializeComponent()
+
+        ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
+        Me.Text = My.Resources.FormsCaption.dialogIPInput_Title
+        btnOK.Text = My.Resources.Generall.button_OK
+        btnCancel.Text = My.Resources.Generall.button_Cancel
+        lblIntro.Text = My.Resources.FormsCaption.dialogIPInput_Title_Intro
+        lblIPHead.Text = My.Resources.FormsCaption.dialogIPInput_Title_IPAdress
+    End Sub
+
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+
+
+        ' Unfilled mask positions come back as spaces. The split below expects the mask separators
+        ' to arrive as dots.
+        Dim myIP As String = txtIPAdress.Text.Replace(" ", "")
+        If String.IsNullOrEmpty(myIP) Then
+            MsgBox(My.Resources.Generall.error_InvalidIPAdress)
+            Return
+        End If
+        If myIP.Length < 8 Then
+            MsgBox(My.Resources.Generall.error_InvalidIPAdress)
+            Return
+        End If
+
+        'parse chars
+        Dim tmpString() As String = myIP.Split(CChar("."))
+
+        If tmpString.Length <> 4 Then
+            MsgBox(My.Resources.Generall.error_InvalidIPAdress)
+            Return
+        End If
+
+        For j As Integer = 0 To tmpString.Length - 1
+            Dim tmpChar As String = tmpString(j)
+
+            If tmpChar.Length = 0 Then
+                MsgBox(My.Resources.Generall.error_InvalidIPAdress)
+                Return
+            End If
+
+            Dim tmpRes As Boolean = False
+
+            Dim tmpNumber As Integer = 0
+            tmpRes = Integer.TryParse(tmpChar, tmpNumber)
+            If tmpRes = False Then
+                MsgBox(My.Resources.Generall.error_InvalidIPAdress)
+                Return
+            End If
+            If tmpNumber > 255 Then
+                MsgBox(My.Resources.Generall.error_InvalidIPAdress)
+                Return
+            End If
+            If tmpNumber < 0 Then
+                MsgBox(My.Resources.Generall.error_InvalidIPAdress)
+                Return
+            End If
+        Next
+
+        'get Adresses
+        Dim regu As New BlockLib.SystemUtility
+        Dim myAdresses() As String = regu.GetIPAdresses
+
+        For Each strAdress As String In myAdresses
+            If myIP = strAdress Then
+                MsgBox(My.Resources.Generall.error_DontBlockOwnIP)
+                Return
+            End If
+        Next
+
+        ' Loopback is rejected even if GetIPAdresses does not list it.
+        If myIP = "127.0.0.1" Then
+            MsgBox(My.Resources.Generall.error_DontBlockOwnIP)
+            Return
+        End If
+
+        Dim d As New BlockLib.DataAccess.Blocked
+        ' Checked before IPsec so an address is never filtered twice.
+        If d.HasIPAdress(myIP) Then
+            MsgBox(My.Resources.Generall.error_IPExistsAlready)
+            Return
+        End If
+
+        ' In a test environment only the database row is written.
+        If My.Settings.IsTestEnvironment = False Then
+            Dim f As New BlockLib.IPSecWrapper
+            If f.AddFilter(myIP) = False Then
+                MsgBox(My.Resources.Generall.error_CouldNotInsertIPInIPSec, MsgBoxStyle.Exclamation)
+                Return
+            End If
+        End If
+
+
+        ' Runs after the IPsec filter is added. If this insert fails, the filter remains without a
+        ' database record.
+        If d.InsertIPToBlock(myIP) = False Then
+            MsgBox(My.Resources.Generall.error_CouldNotInsertIPInDB, MsgBoxStyle.Exclamation)
+            Return
+        End If
+
+        ' The dialog closes only when every step succeeded. Any failure keeps the entry for
+        ' correction.
+        txtIPAdress.Text = String.Empty
+        Me.Close()
+
+    End Sub
+
+End Class
