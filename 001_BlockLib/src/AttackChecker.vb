@@ -313,9 +313,9 @@ Public Class AttackChecker
             Else
 
                 '// Für x-Minuten blockieren
-                blnBlocked = Me.BlockIP(IPAdresse, My.Settings.WhiteListBlockMinutes)
+                blnBlocked = Me.BlockIP(IPAdresse, _Einstellung.WhiteListBlockMinutes)
 
-                If Not blnBlocked Then _Logprovider.Log("Whitelist - Attack could not be locked. Should be locked for " & My.Settings.WhiteListBlockMinutes & " minutes! Option 1 = 0  /// Option2 = 1")
+                If Not blnBlocked Then _Logprovider.Log("Whitelist - Attack could not be locked. Should be locked for " & _Einstellung.WhiteListBlockMinutes & " minutes! Option 1 = 0  /// Option2 = 1")
 
             End If
 
@@ -329,7 +329,7 @@ Public Class AttackChecker
             '// Zeitlich oder nicht.
             If _Einstellung.WhiteListBlockSecondsActivated Then
 
-                intNumberOfAttacks = _DACAttacks.GetNumberOfAttacksForUsernameAndIPAndSeconds(Benutzername, IPAdresse, My.Settings.WhiteListBlockSeconds)
+                intNumberOfAttacks = _DACAttacks.GetNumberOfAttacksForUsernameAndIPAndSeconds(Benutzername, IPAdresse, _Einstellung.WhiteListBlockSeconds)
 
             Else
 
@@ -340,7 +340,7 @@ Public Class AttackChecker
             End If
 
             '// Block nur dann wenn Anzahl der Versuche erreicht wurde
-            If intNumberOfAttacks > My.Settings.WhiteListBlockTries Then
+            If intNumberOfAttacks > _Einstellung.WhiteListBlockTries Then
 
                 '// Nun entscheiden wir, ob permanent oder nur eine gewisse Minutenanzahl blockieren
                 If _Einstellung.WhiteListBlockOption2 = 0 Then
@@ -353,9 +353,9 @@ Public Class AttackChecker
                 Else
 
                     '// Für x-Minuten blockieren
-                    blnBlocked = Me.BlockIP(IPAdresse, My.Settings.WhiteListBlockMinutes)
+                    blnBlocked = Me.BlockIP(IPAdresse, _Einstellung.WhiteListBlockMinutes)
 
-                    If Not blnBlocked Then _Logprovider.Log("Whitelist - Attack could not be locked. Should be locked for " & My.Settings.WhiteListBlockMinutes & " minutes! Option 1 = 1 /// Option 2 = 1")
+                    If Not blnBlocked Then _Logprovider.Log("Whitelist - Attack could not be locked. Should be locked for " & _Einstellung.WhiteListBlockMinutes & " minutes! Option 1 = 1 /// Option 2 = 1")
 
                 End If
 

@@ -61,6 +61,7 @@ namespace IPBlockControlerService
         private void InitializeComponent()
         {
             this.ServiceName = "IPBlockControlerService";
+            this.CanPauseAndContinue = true;
         }
  
         private string[] _strListIPAddresses;
@@ -96,7 +97,7 @@ namespace IPBlockControlerService
  
         protected override void OnStart(string[] args)
         {
-            SettingsManager settings = new SettingsManager();
+            Einstellungsmanager settings = new Einstellungsmanager();
             StringBuilder sb = new StringBuilder();
             Einstellungsmanager einstellung; 
  
@@ -342,7 +343,7 @@ namespace IPBlockControlerService
                     strIP = Conversions.ToString(row["B_IP"]);
                     // The creation date goes with each filter so the block keeps its original
                     // start time after a reload.
-                    dteCreatedate = Conversions.ToDate(row["B_CREATEDATE"]);
+                    dteCreatedate = Conversions.ToDate(row["B_CREATEDDATE"]);
                     objIpSec.AddFilter(strIP, dteCreatedate);
                 }
             }

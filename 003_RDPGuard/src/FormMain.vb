@@ -253,7 +253,9 @@ Public Class FormMain
 
     Private Sub FormMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' SetState runs before CheckDemo so an expired demo is disabled before the register dialog
-        ' opens.
+        ' opens. The timer refreshes the counts on the window's own thread.
+        _timer.SynchronizingObject = Me
+        _timer.Start()
         Me.LoadData()
         Me.SetState()
         Me.CheckDemo()

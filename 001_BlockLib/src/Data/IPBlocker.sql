@@ -1,0 +1,27 @@
+-- Schema of the IPBlocker database (IPBlocker.sdf), with the tables and columns that the SQL in
+-- DataAccess names. Text columns compare without regard to case, as SQL Server Compact does.
+CREATE TABLE ATTACKS (
+    AT_ID INTEGER PRIMARY KEY AUTOINCREMENT,
+    AT_WORKSTATION NVARCHAR(255) COLLATE NOCASE,
+    AT_IP NVARCHAR(50) COLLATE NOCASE,
+    AT_AIM_ACCOUNT_NAME NVARCHAR(255) COLLATE NOCASE,
+    AT_DATE DATETIME
+);
+
+CREATE TABLE Blocked (
+    B_ID INTEGER PRIMARY KEY AUTOINCREMENT,
+    B_IP NVARCHAR(50) COLLATE NOCASE,
+    B_CREATEDDATE DATETIME,
+    B_PERSISTENT BIT,
+    B_RELEASEDATE DATETIME
+);
+
+CREATE TABLE Blacklist (
+    BL_Username NVARCHAR(255) COLLATE NOCASE,
+    BL_CreatedDate DATETIME
+);
+
+CREATE TABLE WhiteList (
+    WL_Username NVARCHAR(255) COLLATE NOCASE,
+    WL_CreatedDate DATETIME
+);
