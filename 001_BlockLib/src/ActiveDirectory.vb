@@ -424,7 +424,7 @@ Public Class ActiveDirectory
         End If
     End Sub
     Public Function isClientDeactivated(ByVal userAccountControl As String) As Boolean
-        Return Not (Right(Hex(userAccountControl), 1) = 2)
+        Return Right(Hex(userAccountControl), 1) = 2
     End Function
 
     ''' <summary>
