@@ -13,6 +13,7 @@ Public Module TestEnvironment
     Public ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
     Private ReadOnly ConfigFile As String = Path.Combine(Folder, "RDP-Guard.exe.config")
     Private ReadOnly BuiltConfig As String = File.ReadAllText(ConfigFile)
+    Private ReadOnly NetshState As String = Path.Combine(Folder, "netsh.state")
 
     ''' <summary>
     ''' Turns BlockLib's IsTestEnvironment on, so that the database, the log and the licence file
@@ -51,18 +52,16 @@ Public Module TestEnvironment
     ''' Points netsh.exe at an empty state file of the tests' own.
     ''' </summary>
     Private Sub ResetNetsh()
-        Dim state As String = Path.Combine(Folder, "netsh.state")
-        File.Delete(state)
-        Environment.SetEnvironmentVariable("NETSH_STATE", state)
+        File.Delete(NetshState)
+        Environment.SetEnvironmentVariable("NETSH_STATE", NetshState)
     End Sub
 
     ''' <summary>
     ''' The addresses netsh holds filters for.
     ''' </summary>
     Public Function NetshFilters() As List(Of String)
-        Dim state As String = Path.Combine(Folder, "netsh.state")
-        If Not File.Exists(state) Then Return New List(Of String)
-        Return File.ReadAllLines(state).Where(Function(l) l.StartsWith("filter" & vbTab)).Select(Function(l) l.Split(vbTab)(2)).ToList()
+        If Not File.Exists(NetshState) Then Return New List(Of String)
+        Return File.ReadAllLines(NetshState).Where(Function(l) l.StartsWith("filter" & vbTab)).Select(Function(l) l.Split(vbTab)(2)).ToList()
     End Function
 
     ''' <summary>
@@ -73,6 +72,17 @@ Public Module TestEnvironment
         Using log As New EventLog("Security")
             log.Clear()
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Waits up to 20 seconds for what another thread or process does.
+    ''' </summary>
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean))
+        For attempt As Integer = 1 To 100
+            If condition() Then Return
+            Threading.Thread.Sleep(200)
+        Next
+        Assert.True(condition())
     End Sub
 
     Public Function LogText() As String

@@ -50,15 +50,6 @@ namespace IPBlockControlerService.Tests
             Prepare();
         }
 
-        private static void WaitFor(Func<bool> condition)
-        {
-            for (int i = 0; i < 100 && !condition(); i++)
-            {
-                Thread.Sleep(200);
-            }
-            Assert.True(condition());
-        }
-
         [Fact]
         public void Service_LogsItsSettingsOnStart_AndRunsTheTimerOnlyWhileRunning()
         {

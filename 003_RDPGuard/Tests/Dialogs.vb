@@ -31,17 +31,6 @@ Public Module Dialogs
         Return shown
     End Function
 
-    ''' <summary>
-    ''' Waits up to 20 seconds for what another process does.
-    ''' </summary>
-    Public Sub WaitFor(ByVal condition As Func(Of Boolean))
-        For attempt As Integer = 1 To 100
-            If condition() Then Return
-            Threading.Thread.Sleep(200)
-        Next
-        Assert.True(condition())
-    End Sub
-
     Private Function Describe(ByVal form As Form) As String
         Dim text As FieldInfo = form.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         If text IsNot Nothing Then Return CStr(text.GetValue(form))
