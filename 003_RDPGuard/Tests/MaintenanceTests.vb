@@ -28,6 +28,24 @@ Public Class MaintenanceTests
     End Sub
 
     <Fact>
+    Public Sub Register_BuyHandsTheOpenerTheShopAddressWithTheMAC()
+        Dim opened As String = Path.Combine(Folder, "xdg-open.log")
+        File.Delete(opened)
+        Environment.SetEnvironmentVariable("XDG_OPEN_LOG", opened)
+
+        Using form As New FormRegister
+            form.Show()
+            form.btnBuy.PerformClick()
+            WaitFor(Function() File.Exists(opened))
+            Assert.True(form.Visible)
+        End Using
+        Dim mac As String = Web.HttpUtility.UrlEncode(New SystemUtility().Get_MACAddress())
+        Assert.NotEqual("", mac)
+        Assert.Equal("https://secure.shareit.com/shareit/cart.html?PRODUCT[300501984]=1&ADD[300501984][ADDITIONAL1]=" & mac,
+                     File.ReadAllText(opened).TrimEnd())
+    End Sub
+
+    <Fact>
     Public Sub Maintenance_ImportStoresTheFailedLogonsOfTheSecurityLog()
         ClearSecurityLog()
         FailedLogon.Program.Write("admin", "10.0.0.1", "PC1")

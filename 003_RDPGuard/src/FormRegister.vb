@@ -65,8 +65,13 @@ Public Class FormRegister
         Dim proc As New Process()
         With proc.StartInfo
             .FileName = url
+            ' Mono on Linux opens no URL through the shell: the desktop's opener takes it.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                .FileName = "xdg-open"
+                .Arguments = """" & url & """"
+            End If
         End With
-        ' A URL as FileName is opened through the shell, so the default browser handles it.
+        ' On Windows a URL as FileName is opened through the shell, so the default browser handles it.
         proc.Start()
 
     End Sub
