@@ -57,6 +57,7 @@ Public Class ActiveDirectoryTests
         Assert.Equal({"Star"}, Sorted(Directory.GetObject("Eve*(x)", Server)("sn")))
         Assert.Empty(Directory.GetObject("Eve*", Server))
         Assert.Empty(Directory.GetObject("Nobody", Server))
+        Assert.Empty(Directory.GetDuplicateKeys("sn", name:="Nobody", domain:=Server))
     End Sub
 
     <Fact>

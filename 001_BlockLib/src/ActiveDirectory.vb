@@ -162,12 +162,13 @@ Public Class ActiveDirectory
         Dim returnst As New ArrayList
         Dim DirectoryEntry As DirectoryEntry
         If LoadedDE Is Nothing Then
-            Dim entry As New DirectoryEntry("LDAP://" & domain & "/", user, pass, AuthenticationTypes.Delegation)
+            Dim entry As New DirectoryEntry("LDAP://" & domain & "/", user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
             Dim searcher As New DirectorySearcher(entry)
             ' Escaping makes wildcards and parentheses in the name match literally instead of
             ' changing the filter.
             searcher.Filter = "(name=" & EscapeFilterValue(name) & ")"
-            DirectoryEntry = searcher.FindOne.GetDirectoryEntry
+            Dim save As SearchResult = searcher.FindOne
+            If save IsNot Nothing Then DirectoryEntry = save.GetDirectoryEntry
         Else
             DirectoryEntry = LoadedDE
         End If
@@ -205,7 +206,7 @@ Public Class ActiveDirectory
     Public Function GetObject(ByVal name As String, ByVal domain As String) As SortedList(Of String, ArrayList)
         Dim st As New SortedList(Of String, ArrayList)
         Dim DirectoryEntry As DirectoryEntry
-        Dim entry As New DirectoryEntry("LDAP://" & domain, user, pass, AuthenticationTypes.Delegation)
+        Dim entry As New DirectoryEntry("LDAP://" & domain, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
         Dim searcher As New DirectorySearcher(entry)
         searcher.Filter = "(name=" & EscapeFilterValue(name) & ")"
         Dim save As SearchResult = searcher.FindOne
@@ -224,14 +225,14 @@ Public Class ActiveDirectory
     ''' without a check.
     ''' </summary>
     Public Function GetDirectoryEntry(ByVal name As String, ByVal domain As String) As DirectoryEntry
-        Dim entry As New DirectoryEntry("LDAP://" & domain, user, pass, AuthenticationTypes.Delegation)
+        Dim entry As New DirectoryEntry("LDAP://" & domain, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
         Dim searcher As New DirectorySearcher(entry)
         searcher.Filter = "(name=" & EscapeFilterValue(name) & ")"
         Dim save As SearchResult = searcher.FindOne
         Return save.GetDirectoryEntry
     End Function
     Public Function GetDirectoryEntry(ByVal distinguishedname As String) As DirectoryEntry
-        Dim entry As New DirectoryEntry(distinguishedname, user, pass, AuthenticationTypes.Delegation)
+        Dim entry As New DirectoryEntry(distinguishedname, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
         Dim searcher As New DirectorySearcher(entry)
         Dim save As SearchResult = searcher.FindOne
         Return save.GetDirectoryEntry
@@ -262,7 +263,7 @@ Public Class ActiveDirectory
         Dim Members As List(Of __Object)
     End Structure
     Public Function GetGroup(ByVal GroupDSN As String, Optional ByVal IncludeMembers As Boolean = False) As __Group
-        Dim entry As New DirectoryEntry(GroupDSN, user, pass, AuthenticationTypes.Delegation)
+        Dim entry As New DirectoryEntry(GroupDSN, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
         Dim push As __Group
         push.Name = GetGroupDetails(GroupDSN, entry).Name
         push.Description = GetGroupDetails(GroupDSN, entry).Description
@@ -282,7 +283,7 @@ Public Class ActiveDirectory
     Public Function GetMembers(ByVal searchpath As String) As List(Of __Object)
         Dim returnList As New List(Of __Object)
         Try
-            Dim entry As New DirectoryEntry(searchpath, user, pass, AuthenticationTypes.Delegation)
+            Dim entry As New DirectoryEntry(searchpath, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
             For Each member As DirectoryEntry In entry.Children
                 Dim tmpOBJ As __Object = GetGroupDetails(member.Path, member)
                 returnList.Add(tmpOBJ)
@@ -303,7 +304,7 @@ Public Class ActiveDirectory
         Catch ex As Exception
             root = ""
         End Try
-        Dim entry As New DirectoryEntry(Group.DistinguishedName, user, pass, AuthenticationTypes.Delegation)
+        Dim entry As New DirectoryEntry(Group.DistinguishedName, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
         Dim Isagroup As Boolean = False
         Dim IsOU As Boolean = False
         ' Every class chain includes "top", so the group test is made first and anything that is
@@ -335,7 +336,7 @@ Public Class ActiveDirectory
         Dim push As __Object
         Try
             If LoadedDE Is Nothing Then
-                entry = New DirectoryEntry(groupcn, user, pass, AuthenticationTypes.Delegation)
+                entry = New DirectoryEntry(groupcn, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
             Else
                 entry = LoadedDE
             End If

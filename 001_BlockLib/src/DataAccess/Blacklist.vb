@@ -43,9 +43,11 @@ Public Class Blacklist
 
         Catch ex As Exception
             Me.LogProvider.Log("Blacklist - HasUsername DB Error: " & ex.Message)
+            Me.CloseConnection()
             Return True
         End Try
 
+        Me.CloseConnection()
 
         Return Not intReturn = 0
 
@@ -79,7 +81,7 @@ Public Class Blacklist
 
     ''' <summary>
     ''' Deletes every row with this name at once. Returns True only if a row was removed. An error
-    ''' gives False without a log entry.
+    ''' is logged and gives False.
     ''' </summary>
     Public Function DeleteUsername(ByVal strUsername As String) As Boolean
         Dim sqlCommand As New System.Data.SqlServerCe.SqlCeCommand
@@ -93,6 +95,7 @@ Public Class Blacklist
         Try
             blnReturn = sqlCommand.ExecuteNonQuery > 0
         Catch ex As Exception
+            Me.LogProvider.Log("BlackList - DeleteUsername DB Error: " & ex.Message)
             blnReturn = False
         End Try
 

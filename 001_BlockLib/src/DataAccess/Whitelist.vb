@@ -41,8 +41,11 @@ Namespace DataAccess
                 dbCount = CInt(cmd.ExecuteScalar)
             Catch ex As Exception
                 LogProvider.Log("WhiteList - HasUsername DB Error: " & ex.Message)
+                CloseConnection()
                 Return True
             End Try
+
+            CloseConnection()
 
             If dbCount = 0 Then
                 Return False
@@ -91,6 +94,7 @@ Namespace DataAccess
             Try
                 dbResult = (cmd.ExecuteNonQuery > 0)
             Catch ex As Exception
+                LogProvider.Log("WhiteList - DeleteUsername DB Error: " & ex.Message)
                 dbResult = False
             End Try
 
