@@ -139,6 +139,17 @@ namespace IPBlockControlerService.Tests
                 wrapper.AddFilter("10.0.0.9");
                 service.Sweep();
                 Assert.Equal(new[] { "10.0.0.1", "10.0.0.3", "10.0.0.9" }, NetshFilters());
+
+                // Where the blocks cannot be read back (here a damaged date), the filter list is
+                // not cleared.
+                blocked.InsertIPToBlock("10.0.0.4", -1);
+                var damage = new System.Data.SqlServerCe.SqlCeCommand { Connection = blocked.Connection, CommandText = "UPDATE Blocked SET B_CREATEDDATE = 'damaged' WHERE B_IP = '10.0.0.3'" };
+                blocked.OpenConnection();
+                damage.ExecuteNonQuery();
+                blocked.CloseConnection();
+                Assert.ThrowsAny<Exception>(() => service.Sweep());
+                Assert.False(blocked.HasIPAdress("10.0.0.4"));
+                Assert.Equal(new[] { "10.0.0.1", "10.0.0.3", "10.0.0.9" }, NetshFilters());
             }
         }
 

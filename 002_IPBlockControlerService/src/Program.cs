@@ -320,6 +320,14 @@ namespace IPBlockControlerService
             if (blsDeleted)
             {
                 objIpSec = new IPSecWrapper();
+                // The blocks are read before the filter list is cleared, so a failed read leaves
+                // the list as it is.
+                tblBlockedIP = blocked.GetBlockedIPs();
+                if (tblBlockedIP == null)
+                {
+                    return;
+                }
+
                 // The whole filter list is cleared first and then refilled from the database, so
                 // between these steps no address is blocked.
                 if (!objIpSec.IPFilterlisteLöschen())
@@ -327,14 +335,6 @@ namespace IPBlockControlerService
                     _LogProvider.Log("Das Synchronisieren der IP's der DB mit den IP's in IP-Sec ist fehlgeschlagen.");
                     // If clearing fails, the database has already dropped the expired rows but
                     // IPsec keeps them until a later sweep deletes something again.
-                    return;
-                }
- 
-                tblBlockedIP = blocked.GetBlockedIPs();
-                if (tblBlockedIP == null)
-                {
-                    // A null table leaves the filter list empty until the next sweep that deletes
-                    // rows.
                     return;
                 }
  
