@@ -61,7 +61,7 @@ Public Class FormMainTests
     End Sub
 
     <Fact>
-    Public Sub Deactivating_StopsTheService_AndUnassignsThePolicy()
+    Public Sub Activating_ShowsTheRunningService_AndDeactivating_StopsItAndUnassignsThePolicy()
         Dim ipsec As New IPSecWrapper
         ipsec.EnsurePolicyWorking()
         Dim service As New ServiceController With {.ServiceName = "IPBlockControlerService"}
@@ -73,6 +73,28 @@ Public Class FormMainTests
                 End Function)
 
         Using form As New FormMain
+            ' Activating waits for the service on a thread of its own, which must not touch the
+            ' window's controls directly (the window and its label are made as on screen).
+            Dim windowHandles As IntPtr() = {form.Handle, form.lblStatus.Handle}
+            form.lblStatus.Text = Caption.formMain_State_Initializing
+            Dim failure As Exception = Nothing
+            Dim check As New Threading.Thread(Sub()
+                                                  Try
+                                                      form.CheckService()
+                                                  Catch ex As Exception
+                                                      failure = ex
+                                                  End Try
+                                              End Sub)
+            Control.CheckForIllegalCrossThreadCalls = True
+            check.Start()
+            WaitFor(Function()
+                        Application.DoEvents()
+                        Return Not check.IsAlive
+                    End Function)
+            Control.CheckForIllegalCrossThreadCalls = False
+            Assert.Null(failure)
+            Assert.Equal(Caption.formMain_State_Active, form.lblStatus.Text)
+
             form.SetState()
             Assert.Equal(Caption.formMain_State_Inactive, form.lblStatus.Text)
         End Using

@@ -92,6 +92,7 @@ Public Class ListFormTests
             Assert.True(form.RadioButtonBlockierDauer.Checked)
             form.RadioButtonVersuche.Checked = True
             form.txtVersuche.Text = "7"
+            form.txtZeitraum.Text = ""
             form.RadioButtonDauerhaftblockieren.Checked = True
             form.btnClose.PerformClick()
         End Using
@@ -101,12 +102,14 @@ Public Class ListFormTests
             Assert.False(form.txtFreigabeZeit.Enabled)
             form.RadioButtonBlockierDauer.Checked = True
             form.txtFreigabeZeit.Text = "15"
+            form.txtVersuche.Text = ""
             form.btnClose.PerformClick()
         End Using
 
         settings = New Einstellungsmanager
-        Assert.Equal((1, 7, 0), (settings.WhiteListBlockOption1, settings.WhiteListBlockTries, settings.WhiteListBlockOption2))
-        Assert.Equal((1, 15), (settings.BlacklistBlockOption2, settings.BlacklistBlockMinutes))
+        ' An emptied field keeps the stored value.
+        Assert.Equal((1, 7, 60, 0), (settings.WhiteListBlockOption1, settings.WhiteListBlockTries, settings.WhiteListBlockSeconds, settings.WhiteListBlockOption2))
+        Assert.Equal((1, 15, 5), (settings.BlacklistBlockOption2, settings.BlacklistBlockMinutes, settings.BlacklistBlockTries))
     End Sub
 
     <Fact>
@@ -126,11 +129,12 @@ Public Class ListFormTests
             Assert.False(form.txtVersuche.Enabled)
             form.RadioButtonBlockierDauer.Checked = True
             form.txtFreigabeZeit.Text = "20"
+            form.txtZeitraum.Text = ""
             form.btnClose.PerformClick()
         End Using
 
         settings = New Einstellungsmanager
-        Assert.Equal((0, 4, 1, 20), (settings.DefaultDetectOption1, settings.DefaultDetectTries, settings.DefaultDetectOption2, settings.DefaultDetectMinutes))
+        Assert.Equal((0, 4, 60, 1, 20), (settings.DefaultDetectOption1, settings.DefaultDetectTries, settings.DefaultDetectSeconds, settings.DefaultDetectOption2, settings.DefaultDetectMinutes))
     End Sub
 
 End Class

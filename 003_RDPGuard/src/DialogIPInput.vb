@@ -23,7 +23,7 @@ Public Class DialogIPInput
             MsgBox(My.Resources.Generall.error_InvalidIPAdress)
             Return
         End If
-        If myIP.Length < 8 Then
+        If myIP.Length < 7 Then
             MsgBox(My.Resources.Generall.error_InvalidIPAdress)
             Return
         End If
@@ -96,9 +96,10 @@ Public Class DialogIPInput
         End If
 
 
-        ' Runs after the IPsec filter is added. If this insert fails, the filter remains without a
-        ' database record.
+        ' Runs after the IPsec filter is added. If this insert fails, the filter is removed again, so
+        ' no address is blocked without a database record.
         If d.InsertIPToBlock(myIP) = False Then
+            If My.Settings.IsTestEnvironment = False Then Call New BlockLib.IPSecWrapper().DeleteFilter(myIP)
             MsgBox(My.Resources.Generall.error_CouldNotInsertIPInDB, MsgBoxStyle.Exclamation)
             Return
         End If

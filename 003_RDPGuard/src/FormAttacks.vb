@@ -15,6 +15,10 @@ Public Class FormAttacks
 
     End Sub
 
+    Private Sub FormAttacks_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        _LogReader.Dispose()
+    End Sub
+
     Private Sub FormAttacks_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any failure reading the Security log is shown as a message and leaves the grid empty.
         Try

@@ -241,9 +241,10 @@ Public Class FormBlackList
             em.BlacklistBlockOption1 = 1
         End If
 
-        ' The "00" mask limits these fields to two digits, 0 to 99.
-        em.BlacklistBlockTries = CInt(txtVersuche.Text)
-        em.BlacklistBlockSeconds = CInt(txtZeitraum.Text)
+        ' The "00" mask limits these fields to two digits, 0 to 99. An emptied field keeps the
+        ' stored value.
+        If IsNumeric(txtVersuche.Text) Then em.BlacklistBlockTries = CInt(txtVersuche.Text)
+        If IsNumeric(txtZeitraum.Text) Then em.BlacklistBlockSeconds = CInt(txtZeitraum.Text)
 
         If RadioButtonDauerhaftblockieren.Checked Then
             em.BlacklistBlockOption2 = 0
@@ -251,7 +252,7 @@ Public Class FormBlackList
             em.BlacklistBlockOption2 = 1
         End If
 
-        em.BlacklistBlockMinutes = CInt(txtFreigabeZeit.Text)
+        If IsNumeric(txtFreigabeZeit.Text) Then em.BlacklistBlockMinutes = CInt(txtFreigabeZeit.Text)
     End Sub
 
     Public Sub FillData()

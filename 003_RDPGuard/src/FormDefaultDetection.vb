@@ -135,14 +135,14 @@ Public Class FormDefaultDetection
             Manager.DefaultDetectOption1 = 1
         End If
         ' The "00" mask limits these fields to two digits, 0 to 99. Values are saved whichever
-        ' option is chosen.
-        Manager.DefaultDetectTries = CType(txtVersuche.Text, Integer)
-        Manager.DefaultDetectSeconds = CType(txtZeitraum.Text, Integer)
+        ' option is chosen; an emptied field keeps the stored value.
+        If IsNumeric(txtVersuche.Text) Then Manager.DefaultDetectTries = CType(txtVersuche.Text, Integer)
+        If IsNumeric(txtZeitraum.Text) Then Manager.DefaultDetectSeconds = CType(txtZeitraum.Text, Integer)
         If RadioButtonDauerhaftblockieren.Checked Then
             Manager.DefaultDetectOption2 = 0
         Else
             Manager.DefaultDetectOption2 = 1
         End If
-        Manager.DefaultDetectMinutes = CType(txtFreigabeZeit.Text, Integer)
+        If IsNumeric(txtFreigabeZeit.Text) Then Manager.DefaultDetectMinutes = CType(txtFreigabeZeit.Text, Integer)
     End Sub
 End Class

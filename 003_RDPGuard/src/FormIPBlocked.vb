@@ -15,7 +15,7 @@ Public Class FormIPBlocked
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
         Me.Text = My.Resources.FormsCaption.formIPBlocked_Title
-        Me.Aktion.HeaderText = My.Resources.FormsCaption.formIPBlocked_Title
+        Me.Aktion.HeaderText = My.Resources.FormsCaption.formIPBlocked_Column_Action
         Me.Aktion.Text = My.Resources.FormsCaption.formIPBlocked_ColumnText_Action
         Me.B_IP.HeaderText = My.Resources.FormsCaption.formIPBlocked_Column_IP
         Me.B_CREATEDDATE.HeaderText = My.Resources.FormsCaption.formIPBlocked_Column_BlockDate

@@ -368,11 +368,12 @@ Public Class FormMain
         Dim tmpAttacks As New DataAccess.Attacks()
         Dim tmpAnzahlAtt As Integer = tmpAttacks.GetNumberOfAttacks()
 
-        ' With zero attacks the link keeps its current text, which is the "none" text set in the
-        ' constructor unless an earlier count replaced it.
+        ' With zero attacks the link shows the "none" text again.
         If (tmpAnzahlAtt > 0) Then
             ausgabe = tmpAnzahlAtt & " " & My.Resources.FormsCaption.formMain_Link_ShowAttacks
             Me.lnkAttacks.Text = ausgabe
+        Else
+            Me.lnkAttacks.Text = My.Resources.FormsCaption.formMain_Link_ShowAttacksNone
         End If
 
         Dim tmpBlocked As New DataAccess.Blocked()
@@ -381,6 +382,8 @@ Public Class FormMain
         If (tmpAnzahlBl > 0) Then
             ausgabe = tmpAnzahlBl & " " & My.Resources.FormsCaption.formMain_Link_ShowBlocked
             Me.lnkBlockierteIPs.Text = ausgabe
+        Else
+            Me.lnkBlockierteIPs.Text = My.Resources.FormsCaption.formMain_Link_ShowBlockedNone
         End If
 
         ' Setting Checked raises the CheckedChanged handlers, which write the same values back to
@@ -485,8 +488,11 @@ Public Class FormMain
             Thread.Sleep(2000)
 
             If tryCounter > 10 Then
-                Me.lblStatus.Text = My.Resources.FormsCaption.formMain_State_Error
-                Me.lblStatus.ForeColor = Color.Red
+                ' This runs on the polling thread, so the label is set on the window's thread.
+                Me.Invoke(Sub()
+                              Me.lblStatus.Text = My.Resources.FormsCaption.formMain_State_Error
+                              Me.lblStatus.ForeColor = Color.Red
+                          End Sub)
                 gegangengekommen = False
                 Exit While
             End If
@@ -495,8 +501,10 @@ Public Class FormMain
         End While
 
         If gegangengekommen Then
-            Me.lblStatus.Text = My.Resources.FormsCaption.formMain_State_Active
-            Me.lblStatus.ForeColor = Color.DarkGreen
+            Me.Invoke(Sub()
+                          Me.lblStatus.Text = My.Resources.FormsCaption.formMain_State_Active
+                          Me.lblStatus.ForeColor = Color.DarkGreen
+                      End Sub)
         End If
     End Sub
 
@@ -541,20 +549,21 @@ Public Class FormMain
 
 
     Public Sub CheckAuditLoggonEnabled()
-        Dim securityLog As New EventLog("Security")
         Dim found As Boolean = False
 
         ' The scan stops at the first entry the converter turns into an Attack; an empty log or
         ' one with no such entry leads to the message.
-        For Each evt As EventLogEntry In securityLog.Entries
-            Dim tmpEventConverter As New EventToAttackConverter()
-            Dim tmpAttack As Attack = tmpEventConverter.GetAttackFromEvent(evt)
+        Using securityLog As New EventLog("Security")
+            For Each evt As EventLogEntry In securityLog.Entries
+                Dim tmpEventConverter As New EventToAttackConverter()
+                Dim tmpAttack As Attack = tmpEventConverter.GetAttackFromEvent(evt)
 
-            If Not tmpAttack Is Nothing Then
-                found = True
-                Exit For
-            End If
-        Next
+                If Not tmpAttack Is Nothing Then
+                    found = True
+                    Exit For
+                End If
+            Next
+        End Using
 
         If Not found Then
             MsgBox(My.Resources.Generall.error_NoAuditLogon_Message, MsgBoxStyle.Information, My.Resources.Generall.error_NoAuditLogon_Title)

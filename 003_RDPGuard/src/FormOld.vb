@@ -18,6 +18,9 @@ Public Class FormOld
         _LogReader.EnableRaisingEvents = False
 
     End Sub
+    Private Sub FormOld_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        _LogReader.Dispose()
+    End Sub
     Private Sub btnInstall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInstall.Click
         Dim objWrapper As BlockLib.IPSecWrapper
         objWrapper = New BlockLib.IPSecWrapper
@@ -103,6 +106,7 @@ Public Class FormOld
             MsgBox(so)
         End If
         p.WaitForExit()
+        p.Dispose()
     End Sub
     Sub IPFilter_FilterlistLöschen()
         Dim p As New Process
@@ -129,6 +133,7 @@ Public Class FormOld
             MsgBox(so)
         End If
         p.WaitForExit()
+        p.Dispose()
     End Sub
 
 
@@ -159,6 +164,7 @@ Public Class FormOld
             MsgBox(so)
         End If
         p.WaitForExit()
+        p.Dispose()
     End Sub
     Sub IPFilter_FilterErstellen(ByVal strIPToBlock As String)
         Dim p As New Process
@@ -190,6 +196,7 @@ Public Class FormOld
             MsgBox(so)
         End If
         p.WaitForExit()
+        p.Dispose()
     End Sub
     Sub IPFilter_RegelErstellen()
         Dim p As New Process
@@ -218,6 +225,7 @@ Public Class FormOld
             MsgBox(so)
         End If
         p.WaitForExit()
+        p.Dispose()
     End Sub
     Sub IPFilter_PolicyAktivieren()
         Dim p As New Process
@@ -245,6 +253,7 @@ Public Class FormOld
             MsgBox(so)
         End If
         p.WaitForExit()
+        p.Dispose()
     End Sub
 
     Private Sub btnCheckConnection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCheckConnection.Click

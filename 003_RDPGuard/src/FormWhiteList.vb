@@ -249,9 +249,9 @@ Public Class FormWhiteList
         End If
 
         ' The "00" masks allow at most two digits, so tries, seconds and minutes stay within 0 to
-        ' 99.
-        EM.WhiteListBlockTries = CInt(txtVersuche.Text)
-        EM.WhiteListBlockSeconds = CInt(txtZeitraum.Text)
+        ' 99. An emptied field keeps the stored value.
+        If IsNumeric(txtVersuche.Text) Then EM.WhiteListBlockTries = CInt(txtVersuche.Text)
+        If IsNumeric(txtZeitraum.Text) Then EM.WhiteListBlockSeconds = CInt(txtZeitraum.Text)
 
         If RadioButtonDauerhaftblockieren.Checked = True Then
             EM.WhiteListBlockOption2 = 0
@@ -259,7 +259,7 @@ Public Class FormWhiteList
             EM.WhiteListBlockOption2 = 1
         End If
 
-        EM.WhiteListBlockMinutes = CInt(txtFreigabeZeit.Text)
+        If IsNumeric(txtFreigabeZeit.Text) Then EM.WhiteListBlockMinutes = CInt(txtFreigabeZeit.Text)
     End Sub
 
     ''' <summary>

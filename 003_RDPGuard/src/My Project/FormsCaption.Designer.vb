@@ -267,6 +267,12 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property formIPBlocked_Column_Action() As String
+            Get
+                Return ResourceManager.GetString("formIPBlocked_Column_Action")
+            End Get
+        End Property
+
         Friend ReadOnly Property formIPBlocked_Column_BlockDate() As String
             Get
                 Return ResourceManager.GetString("formIPBlocked_Column_BlockDate")
