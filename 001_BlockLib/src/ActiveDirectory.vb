@@ -167,8 +167,8 @@ Public Class ActiveDirectory
             ' Escaping makes wildcards and parentheses in the name match literally instead of
             ' changing the filter.
             searcher.Filter = "(name=" & EscapeFilterValue(name) & ")"
-            Dim save As SearchResult = searcher.FindOne
-            If save IsNot Nothing Then DirectoryEntry = save.GetDirectoryEntry
+            Dim result As SearchResult = searcher.FindOne
+            If result IsNot Nothing Then DirectoryEntry = result.GetDirectoryEntry
         Else
             DirectoryEntry = LoadedDE
         End If
@@ -209,9 +209,9 @@ Public Class ActiveDirectory
         Dim entry As New DirectoryEntry("LDAP://" & domain, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
         Dim searcher As New DirectorySearcher(entry)
         searcher.Filter = "(name=" & EscapeFilterValue(name) & ")"
-        Dim save As SearchResult = searcher.FindOne
-        If save IsNot Nothing Then
-            DirectoryEntry = save.GetDirectoryEntry
+        Dim result As SearchResult = searcher.FindOne
+        If result IsNot Nothing Then
+            DirectoryEntry = result.GetDirectoryEntry
             For Each pr As String In DirectoryEntry.Properties.PropertyNames
                 ' Passing the loaded entry avoids a second search for every property.
                 Dim tmpal As ArrayList = GetDuplicateKeys(pr, DirectoryEntry, "", "")
@@ -228,14 +228,14 @@ Public Class ActiveDirectory
         Dim entry As New DirectoryEntry("LDAP://" & domain, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
         Dim searcher As New DirectorySearcher(entry)
         searcher.Filter = "(name=" & EscapeFilterValue(name) & ")"
-        Dim save As SearchResult = searcher.FindOne
-        Return save.GetDirectoryEntry
+        Dim result As SearchResult = searcher.FindOne
+        Return result.GetDirectoryEntry
     End Function
     Public Function GetDirectoryEntry(ByVal distinguishedname As String) As DirectoryEntry
         Dim entry As New DirectoryEntry(distinguishedname, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
         Dim searcher As New DirectorySearcher(entry)
-        Dim save As SearchResult = searcher.FindOne
-        Return save.GetDirectoryEntry
+        Dim result As SearchResult = searcher.FindOne
+        Return result.GetDirectoryEntry
     End Function
 
     Public Function GetPropertyValue(ByVal [property] As String, Optional ByVal LoadedDE As DirectoryEntry = Nothing, Optional ByVal objectname As String = "", Optional ByVal domain As String = "") As ArrayList
@@ -264,17 +264,17 @@ Public Class ActiveDirectory
     End Structure
     Public Function GetGroup(ByVal GroupDSN As String, Optional ByVal IncludeMembers As Boolean = False) As __Group
         Dim entry As New DirectoryEntry(GroupDSN, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
-        Dim push As __Group
-        push.Name = GetGroupDetails(GroupDSN, entry).Name
-        push.Description = GetGroupDetails(GroupDSN, entry).Description
-        push.DistinguishedName = GetGroupDetails(GroupDSN, entry).DistinguishedName
+        Dim group As __Group
+        group.Name = GetGroupDetails(GroupDSN, entry).Name
+        group.Description = GetGroupDetails(GroupDSN, entry).Description
+        group.DistinguishedName = GetGroupDetails(GroupDSN, entry).DistinguishedName
         Dim __obj As __Object
-        __obj.DistinguishedName = push.DistinguishedName
-        __obj.Name = push.Name
-        __obj.Description = push.Description
+        __obj.DistinguishedName = group.DistinguishedName
+        __obj.Name = group.Name
+        __obj.Description = group.Description
         ' Without IncludeMembers, Members is Nothing, not an empty list.
-        If IncludeMembers = True Then push.Members = GetGroupMembers(__obj) Else push.Members = Nothing
-        Return push
+        If IncludeMembers = True Then group.Members = GetGroupMembers(__obj) Else group.Members = Nothing
+        Return group
     End Function
     ''' <summary>
     ''' Lists the direct children of the container. Any error stops the walk and returns the
@@ -298,7 +298,6 @@ Public Class ActiveDirectory
         Dim root As String = ""
         Try
             Dim indx As Integer = Group.DistinguishedName.IndexOf("/") + 2
-            Dim len As Integer = Group.DistinguishedName.Length
             Dim indx2 As Integer = Group.DistinguishedName.LastIndexOf("/")
             root = Group.DistinguishedName.Substring(indx, indx2 - indx)
         Catch ex As Exception
@@ -333,7 +332,7 @@ Public Class ActiveDirectory
     End Function
     Public Function GetGroupDetails(ByVal groupcn As String, Optional ByVal LoadedDE As DirectoryEntry = Nothing) As __Object
         Dim entry As DirectoryEntry
-        Dim push As __Object
+        Dim details As __Object
         Try
             If LoadedDE Is Nothing Then
                 entry = New DirectoryEntry(groupcn, user, pass, AuthenticationTypes.Secure Or AuthenticationTypes.Delegation)
@@ -342,15 +341,15 @@ Public Class ActiveDirectory
             End If
             ' Name is the text after the first "=", so "CN=Admins" gives "Admins", and a name with
             ' a further "=" is cut short there.
-            push.Name = entry.Name.Split(New Char() {"="c})(1)
-            push.DistinguishedName = entry.Path
-            push.Description = CType(entry.Properties("Description").Value, String)
+            details.Name = entry.Name.Split(New Char() {"="c})(1)
+            details.DistinguishedName = entry.Path
+            details.Description = CType(entry.Properties("Description").Value, String)
         Catch ex As Exception
-            push.Name = ex.Message
-            push.DistinguishedName = groupcn
-            push.Description = ""
+            details.Name = ex.Message
+            details.DistinguishedName = groupcn
+            details.Description = ""
         End Try
-        Return push
+        Return details
     End Function
 
     ''' <summary>
@@ -406,12 +405,12 @@ Public Class ActiveDirectory
         Dim domaincollection As DomainControllerCollection = domain.DomainControllers
         Console.WriteLine("Domain Controllers:")
         Console.WriteLine(Space(tabs + 1) & "Name  ;  IPAddress  ;  HighestCommittedUSN  ;  Site  ;  Round Trip Time")
-        For Each do1 As DomainController In domaincollection
-            Console.Write(Space(tabs + 1) & do1.Name & " ; " & do1.IPAddress.ToString & " ; " & do1.HighestCommittedUsn.ToString & " ; " & do1.SiteName.ToString & " ; " & ping.Send(do1.Name).RoundtripTime.ToString & " ms" & vbNewLine)
+        For Each controller As DomainController In domaincollection
+            Console.Write(Space(tabs + 1) & controller.Name & " ; " & controller.IPAddress.ToString & " ; " & controller.HighestCommittedUsn.ToString & " ; " & controller.SiteName.ToString & " ; " & ping.Send(controller.Name).RoundtripTime.ToString & " ms" & vbNewLine)
             If printpartitions Then
                 Console.WriteLine(Space(tabs + 1) & "Partitions:")
-                For Each do2 As String In do1.Partitions
-                    Console.Write(Space(tabs + 3) & do2.ToString & vbNewLine)
+                For Each partition As String In controller.Partitions
+                    Console.Write(Space(tabs + 3) & partition.ToString & vbNewLine)
                 Next
             End If
         Next
@@ -435,7 +434,7 @@ Public Class ActiveDirectory
     Public Function GetAllDomains(ByVal basepath As String) As List(Of String)
         Dim LST_DOMAINS As New List(Of String)
         Dim controller As DomainController = System.DirectoryServices.ActiveDirectory.Domain.GetDomain(New System.DirectoryServices.ActiveDirectory.DirectoryContext(DirectoryContextType.Domain, basepath)).FindDomainController
-        For Each finl As System.DirectoryServices.ActiveDirectory.Domain In controller.Forest.Domains : LST_DOMAINS.Add(finl.Name) : Next
+        For Each forestDomain As System.DirectoryServices.ActiveDirectory.Domain In controller.Forest.Domains : LST_DOMAINS.Add(forestDomain.Name) : Next
         Return LST_DOMAINS
     End Function
     Public Structure __Domain

@@ -18,8 +18,6 @@ Public Class AttackChecker
         _DACAttacks = New DataAccess.Attacks
         _IPSecWrapper = New IPSecWrapper
         _DACBlocked = New Blocked
-        _Logprovider = New LogProvider
-        _Einstellung = New Einstellungsmanager
         _DACWhitelist = New DataAccess.Whitelist
         _DACBlacklist = New DataAccess.Blacklist
     End Sub
