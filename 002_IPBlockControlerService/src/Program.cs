@@ -86,9 +86,9 @@ namespace IPBlockControlerService
             // _lastAttack then drops the repeat.
             _LogReader.EntryWritten += new System.Diagnostics.EntryWrittenEventHandler(EventWritten);
             _LogProvider = new LogProvider();
-            // 60000 ms gives the one-minute sweep; the _timer setter wires Elapsed to
+            // The sweep runs every _INTERVALMINUTES; the _timer setter wires Elapsed to
             // _timer_Elapsed, so the timer must be assigned through the property, not the field.
-            _timer = new Timer(60000);
+            _timer = new Timer(TimeSpan.FromMinutes(_INTERVALMINUTES).TotalMilliseconds);
             _sysInfo = new SystemUtility();
             // Read once at construction, so an address the host gains later is not in the
             // own-address list until the service restarts.
@@ -219,7 +219,7 @@ namespace IPBlockControlerService
                 replacementIndex = 0;
                 foreach (string replacement in evt.Entry.ReplacementStrings)
                 {
-                    LogTxt.AppendLine(Conversions.ToString(replacementIndex) + ": " + replacement);
+                    LogTxt.AppendLine(replacementIndex + ": " + replacement);
                     replacementIndex++;
                 }
                 LogTxt.AppendLine("AttackData:");
@@ -274,7 +274,6 @@ namespace IPBlockControlerService
         }
         #endregion
  
-        // Constant INTERVALMINUTES
         private const int _INTERVALMINUTES = 1;
  
         public void DoLog(string strMessage)
@@ -314,10 +313,10 @@ namespace IPBlockControlerService
             DataTable tblBlockedIP;
             string strIP;
             DateTime dteCreatedate;
-            bool blsDeleted = blocked.DeleteReleasedIPs();
+            bool blnDeleted = blocked.DeleteReleasedIPs();
  
             // Sync all IP-Adresses in DB with IP.Sec
-            if (blsDeleted)
+            if (blnDeleted)
             {
                 objIpSec = new IPSecWrapper();
                 // The blocks are read before the filter list is cleared, so a failed read leaves
