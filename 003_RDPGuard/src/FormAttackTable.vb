@@ -16,17 +16,17 @@ Public Class FormAttackTable
         Workstation.HeaderText = My.Resources.FormsCaption.formAttacks_Column_Workstation
     End Sub
 
-    Private Sub FormAttacks_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormAttackTable_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' On failure only the message is shown; the form still opens, grid empty.
         Try
-            Call LoadFromEventlog()
+            Call LoadFromDatabase()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
 
     End Sub
 
-    Public Sub LoadFromEventlog()
+    Public Sub LoadFromDatabase()
         Dim mAttacks As New BlockLib.DataAccess.Attacks
         Dim mTable As DataTable = mAttacks.GetAttacksAll()
 

@@ -22,7 +22,7 @@ Public Class FormIPBlocked
 
     End Sub
 
-    Private Sub FormIPClocked_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormIPBlocked_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Try
             FillData()
         Catch ex As Exception

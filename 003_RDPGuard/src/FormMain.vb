@@ -187,7 +187,7 @@ Public Class FormMain
         Me._CurrentPosition.X = e.X
         Me._CurrentPosition.Y = e.Y
     End Sub
-    Private Sub SplitContainer1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SplitContainer1.Panel1.MouseMove
+    Private Sub SplitContainer1_Panel1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SplitContainer1.Panel1.MouseMove
         Select Case Me._MouseButton
             Case MouseButtons.Left
                 ' Panel1 sits at the form's top-left corner, so subtracting the press offset keeps
@@ -207,7 +207,7 @@ Public Class FormMain
     ''' <summary>
     ''' Clearing the button ends the drag; later moves only repaint.
     ''' </summary>
-    Private Sub SplitContainer1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SplitContainer1.Panel1.MouseUp
+    Private Sub SplitContainer1_Panel1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SplitContainer1.Panel1.MouseUp
         Me._MouseButton = MouseButtons.None
 
     End Sub
@@ -239,7 +239,7 @@ Public Class FormMain
     End Sub
 
     ' IP-Blockieren
-    Private Sub lnlBlockIP_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkBlockIP.LinkClicked
+    Private Sub lnkBlockIP_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkBlockIP.LinkClicked
         Me.DialogIPInput.ShowDialog()
         ' Reloads the counts after a single address may have been blocked.
         Me.LoadData()
@@ -473,7 +473,7 @@ Public Class FormMain
 
     Public Sub CheckService()
         Dim tryCounter As Integer = 0
-        Dim gegangengekommen As Boolean = True
+        Dim serviceStarted As Boolean = True
 
 
         ' wartezeit darf 20 Sekunden nicht überschreiten
@@ -493,14 +493,14 @@ Public Class FormMain
                               Me.lblStatus.Text = My.Resources.FormsCaption.formMain_State_Error
                               Me.lblStatus.ForeColor = Color.Red
                           End Sub)
-                gegangengekommen = False
+                serviceStarted = False
                 Exit While
             End If
 
 
         End While
 
-        If gegangengekommen Then
+        If serviceStarted Then
             Me.Invoke(Sub()
                           Me.lblStatus.Text = My.Resources.FormsCaption.formMain_State_Active
                           Me.lblStatus.ForeColor = Color.DarkGreen
@@ -572,7 +572,7 @@ Public Class FormMain
 
     End Sub
 
-    Private Sub lblStatus_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblStatus.DoubleClick
+    Private Sub lblStatus_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblStatus.DoubleClick
 
         ' Only a double-click with exactly Ctrl held opens FormOld; no modifier and any other
         ' combination do nothing.

@@ -43,7 +43,7 @@ Partial Class FormOld
         Me.btnDorvarix = New System.Windows.Forms.Button()
         Me.btnEncrypt = New System.Windows.Forms.Button()
         Me.btnIP = New System.Windows.Forms.Button()
-        Me.txtProcArchitecture = New System.Windows.Forms.Button()
+        Me.btnProcArchitecture = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'btnInstall
@@ -159,17 +159,17 @@ Partial Class FormOld
         Me.btnIP.Name = "btnIP"
         Me.btnIP.UseVisualStyleBackColor = True
         '
-        'txtProcArchitecture
+        'btnProcArchitecture
         '
-        resources.ApplyResources(Me.txtProcArchitecture, "txtProcArchitecture")
-        Me.txtProcArchitecture.Name = "txtProcArchitecture"
-        Me.txtProcArchitecture.UseVisualStyleBackColor = True
+        resources.ApplyResources(Me.btnProcArchitecture, "btnProcArchitecture")
+        Me.btnProcArchitecture.Name = "btnProcArchitecture"
+        Me.btnProcArchitecture.UseVisualStyleBackColor = True
         '
         'FormOld
         '
         resources.ApplyResources(Me, "$this")
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.Controls.Add(Me.txtProcArchitecture)
+        Me.Controls.Add(Me.btnProcArchitecture)
         Me.Controls.Add(Me.btnIP)
         Me.Controls.Add(Me.btnEncrypt)
         Me.Controls.Add(Me.btnDorvarix)
@@ -214,6 +214,6 @@ Partial Class FormOld
     Friend WithEvents btnDorvarix As System.Windows.Forms.Button
     Friend WithEvents btnEncrypt As System.Windows.Forms.Button
     Friend WithEvents btnIP As System.Windows.Forms.Button
-    Friend WithEvents txtProcArchitecture As System.Windows.Forms.Button
+    Friend WithEvents btnProcArchitecture As System.Windows.Forms.Button
 
 End Class

@@ -288,7 +288,7 @@ Public Class FormOld
     ''' Minimizing hides the form instead of leaving it in the taskbar. The tray icon's double-click
     ''' is the way back.
     ''' </summary>
-    Private Sub FormHaupt_LocationChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.LocationChanged
+    Private Sub FormOld_LocationChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.LocationChanged
         If WindowState = FormWindowState.Minimized Then
             Hide()
         End If
@@ -471,7 +471,7 @@ Public Class FormOld
 
     End Function
 
-    Private Sub txtProcArchitecture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtProcArchitecture.Click
+    Private Sub btnProcArchitecture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProcArchitecture.Click
         Dim su As New BlockLib.SystemUtility
         MsgBox(su.GetProzessorArchitecture)
     End Sub
