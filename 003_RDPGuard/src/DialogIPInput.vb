@@ -29,7 +29,7 @@ Public Class DialogIPInput
         End If
 
         'parse chars
-        Dim tmpString() As String = myIP.Split(CChar("."))
+        Dim tmpString() As String = myIP.Split("."c)
 
         If tmpString.Length <> 4 Then
             MsgBox(My.Resources.Generall.error_InvalidIPAdress)
@@ -37,18 +37,15 @@ Public Class DialogIPInput
         End If
 
         For j As Integer = 0 To tmpString.Length - 1
-            Dim tmpChar As String = tmpString(j)
+            Dim tmpPart As String = tmpString(j)
 
-            If tmpChar.Length = 0 Then
+            If tmpPart.Length = 0 Then
                 MsgBox(My.Resources.Generall.error_InvalidIPAdress)
                 Return
             End If
 
-            Dim tmpRes As Boolean = False
-
             Dim tmpNumber As Integer = 0
-            tmpRes = Integer.TryParse(tmpChar, tmpNumber)
-            If tmpRes = False Then
+            If Not Integer.TryParse(tmpPart, tmpNumber) Then
                 MsgBox(My.Resources.Generall.error_InvalidIPAdress)
                 Return
             End If
@@ -63,8 +60,8 @@ Public Class DialogIPInput
         Next
 
         'get Adresses
-        Dim regu As New BlockLib.SystemUtility
-        Dim myAdresses() As String = regu.GetIPAdresses
+        Dim sysUtility As New BlockLib.SystemUtility
+        Dim myAdresses() As String = sysUtility.GetIPAdresses
 
         For Each strAdress As String In myAdresses
             If myIP = strAdress Then
@@ -79,17 +76,17 @@ Public Class DialogIPInput
             Return
         End If
 
-        Dim d As New BlockLib.DataAccess.Blocked
+        Dim blocked As New BlockLib.DataAccess.Blocked
         ' Checked before IPsec so an address is never filtered twice.
-        If d.HasIPAdress(myIP) Then
+        If blocked.HasIPAdress(myIP) Then
             MsgBox(My.Resources.Generall.error_IPExistsAlready)
             Return
         End If
 
         ' In a test environment only the database row is written.
         If My.Settings.IsTestEnvironment = False Then
-            Dim f As New BlockLib.IPSecWrapper
-            If f.AddFilter(myIP) = False Then
+            Dim ipSec As New BlockLib.IPSecWrapper
+            If ipSec.AddFilter(myIP) = False Then
                 MsgBox(My.Resources.Generall.error_CouldNotInsertIPInIPSec, MsgBoxStyle.Exclamation)
                 Return
             End If
@@ -98,7 +95,7 @@ Public Class DialogIPInput
 
         ' Runs after the IPsec filter is added. If this insert fails, the filter is removed again, so
         ' no address is blocked without a database record.
-        If d.InsertIPToBlock(myIP) = False Then
+        If blocked.InsertIPToBlock(myIP) = False Then
             If My.Settings.IsTestEnvironment = False Then Call New BlockLib.IPSecWrapper().DeleteFilter(myIP)
             MsgBox(My.Resources.Generall.error_CouldNotInsertIPInDB, MsgBoxStyle.Exclamation)
             Return

@@ -83,7 +83,7 @@ Public Class FormAttacks
                 'complete replacestring
                 Dim ReplaceString As String = ""
                 ReplaceString = ReplaceString & "Kategorie:" & Entr.Category & " // "
-                ReplaceString = ReplaceString & "KategorieNummer:" & CInt(Entr.CategoryNumber) & " // "
+                ReplaceString = ReplaceString & "KategorieNummer:" & Entr.CategoryNumber & " // "
                 ReplaceString = ReplaceString & "Index:" & Entr.Index & " // "
                 ReplaceString = ReplaceString & "Source:" & Entr.Source & " // "
                 ' Appends every replacement string as "index:value // ", e.g. "0:value // 1:value

@@ -11,7 +11,7 @@ Public Class FormBlackList
         Get
             ' The first read creates the data-access object, and the setter can swap in another
             ' one. Setting Nothing makes the next read create a fresh instance.
-            If DirectCast(_DACBlacklist, Object) Is Nothing Then
+            If _DACBlacklist Is Nothing Then
                 _DACBlacklist = New DataAccess.Blacklist
             End If
             Return _DACBlacklist
@@ -24,7 +24,7 @@ Public Class FormBlackList
     Private _DACWhitelist As DataAccess.Whitelist
     Public Property DACWhitelist() As DataAccess.Whitelist
         Get
-            If DirectCast(_DACWhitelist, Object) Is Nothing Then
+            If _DACWhitelist Is Nothing Then
                 _DACWhitelist = New DataAccess.Whitelist
             End If
             Return _DACWhitelist

@@ -363,15 +363,12 @@ Public Class FormMain
 
 #Region "Methods"
     Public Sub LoadData()
-        Dim ausgabe As String
-
         Dim tmpAttacks As New DataAccess.Attacks()
         Dim tmpAnzahlAtt As Integer = tmpAttacks.GetNumberOfAttacks()
 
         ' With zero attacks the link shows the "none" text again.
         If (tmpAnzahlAtt > 0) Then
-            ausgabe = tmpAnzahlAtt & " " & My.Resources.FormsCaption.formMain_Link_ShowAttacks
-            Me.lnkAttacks.Text = ausgabe
+            Me.lnkAttacks.Text = tmpAnzahlAtt & " " & My.Resources.FormsCaption.formMain_Link_ShowAttacks
         Else
             Me.lnkAttacks.Text = My.Resources.FormsCaption.formMain_Link_ShowAttacksNone
         End If
@@ -380,8 +377,7 @@ Public Class FormMain
         Dim tmpAnzahlBl As Integer = tmpBlocked.GetNumberOfBlockedIPs()
 
         If (tmpAnzahlBl > 0) Then
-            ausgabe = tmpAnzahlBl & " " & My.Resources.FormsCaption.formMain_Link_ShowBlocked
-            Me.lnkBlockierteIPs.Text = ausgabe
+            Me.lnkBlockierteIPs.Text = tmpAnzahlBl & " " & My.Resources.FormsCaption.formMain_Link_ShowBlocked
         Else
             Me.lnkBlockierteIPs.Text = My.Resources.FormsCaption.formMain_Link_ShowBlockedNone
         End If
@@ -409,7 +405,7 @@ Public Class FormMain
             Me.lblStatus.ForeColor = Color.DarkGreen
             Me.menuItemStateChange.Text = My.Resources.FormsCaption.formMain_Context_Deactivate
             ' Check Service
-            If Not CBool(My.Settings.IsTestEnvironment) Then
+            If Not My.Settings.IsTestEnvironment Then
 
                 ' Be sure that IPSec policy working
                 If Not Me.IPSecWrapper.EnsurePolicyWorking() Then
@@ -442,7 +438,7 @@ Public Class FormMain
             Me.lblStatus.ForeColor = Color.Red
             Me.menuItemStateChange.Text = My.Resources.FormsCaption.formMain_Context_Activate
             ' Dienst anhalten
-            If Not CBool(My.Settings.IsTestEnvironment) Then
+            If Not My.Settings.IsTestEnvironment Then
 
                 ' The service is stopped before the policy is deactivated; if stopping throws, the
                 ' sub exits and the policy stays in place.
